@@ -38,7 +38,7 @@ Public NotInheritable Class MainPage
         ' no matching elements leaves the grid empty.
         For index As Integer = 0 To UriNode.Count - 1
             ImageFileName = UriNode.ElementAt(index).InnerText
-            Dim uri As String = "ユーザーのサーバー名/ImageFileUpload/ImageData/" + ImageFileName
+            Dim uri As String = Environ("SERVER_NAME") + "/ImageFileUpload/ImageData/" + ImageFileName
             Dim request As HttpWebRequest = WebRequest.CreateHttp(uri)
             request.Method = "GET"
 
