@@ -43,27 +43,30 @@ Public NotInheritable Class MainPage
             request.Method = "GET"
 
             'サーバーから受け取る場合はこちら
-            Using response As WebResponse = Await request.GetResponseAsync()
-                Using stream As Stream = response.GetResponseStream()
+            Try
+                Using response As WebResponse = Await request.GetResponseAsync()
+                    Using stream As Stream = response.GetResponseStream()
 
-                    Dim ms As New InMemoryRandomAccessStream
-                    ' BitmapImage.SetSource needs a random-access stream, so the forward-only
-                    ' response is copied whole into memory first.
-                    Dim outputStream As IOutputStream = ms.GetOutputStreamAt(0)
-                    Await RandomAccessStream.CopyAsync(stream.AsInputStream(), outputStream)
+                        Dim ms As New InMemoryRandomAccessStream
+                        ' BitmapImage.SetSource needs a random-access stream, so the forward-only
+                        ' response is copied whole into memory first.
+                        Dim outputStream As IOutputStream = ms.GetOutputStreamAt(0)
+                        Await RandomAccessStream.CopyAsync(stream.AsInputStream(), outputStream)
 
-                    Dim bmp As New BitmapImage
-                    bmp.SetSource(ms)
-                    Dim img = New Image
-                    ' Every image gets this fixed size, whatever its own dimensions.
-                    img.Width = 640
-                    img.Height = 480
+                        Dim bmp As New BitmapImage
+                        bmp.SetSource(ms)
+                        Dim img = New Image
+                        ' Every image gets this fixed size, whatever its own dimensions.
+                        img.Width = 640
+                        img.Height = 480
 
-                    img.Source = bmp 'imgコントロールにbmpデータをセットする
-                    GridView1.Items.Add(img) 'イメージデータをGrid_Viewにadd
+                        img.Source = bmp 'imgコントロールにbmpデータをセットする
+                        GridView1.Items.Add(img) 'イメージデータをGrid_Viewにadd
 
+                    End Using
                 End Using
-            End Using
+            Catch ex As WebException
+            End Try
 
         Next
     End Sub

@@ -103,7 +103,7 @@ Namespace Windows.UI.Xaml.Controls
     Public Class GridView
         Public WithEvents Items As New ObjectModel.ObservableCollection(Of Object)
         Private Sub Items_CollectionChanged(sender As Object, e As Specialized.NotifyCollectionChangedEventArgs) Handles Items.CollectionChanged
-            If e.NewItems Is Nothing Then Console.WriteLine("Cleared") Else Console.WriteLine($"{e.NewItems(0).Width}x{e.NewItems(0).Height}, {e.NewItems(0).Source.Length} bytes")
+            Console.WriteLine(If(e.NewItems Is Nothing, "Cleared", $"{e.NewItems(0).Width}x{e.NewItems(0).Height}, {e.NewItems(0).Source.Length} bytes"))
         End Sub
     End Class
     Public Class Image

@@ -19,7 +19,9 @@ Public Class MainPageTest
         Console.SetIn(New IO.StringReader("Button1" & vbLf & "Button1" & vbLf))
         Program.Main()
         server.Stop()
+        Console.SetIn(New IO.StringReader("Button1"))
+        Program.Main()
         Dim shown = "Cleared" & vbLf & "640x480, 69 bytes" & vbLf & "640x480, 73 bytes" & vbLf
-        Assert.Equal(shown & shown, output.ToString())
+        Assert.Equal(shown & shown & "Cleared" & vbLf, output.ToString())
     End Sub
 End Class
