@@ -23,16 +23,15 @@ Public NotInheritable Class MainPage
         ' Throws if the file is missing, and this Async Sub has no caller to catch it.
         Dim sFile = Await sFolder.GetFileAsync("ImageFileList.xml")
 
-        Dim sf As StorageFile = sFile
         Dim xset As New Windows.Data.Xml.Dom.XmlLoadSettings()
         xset.ProhibitDtd = False
         xset.ResolveExternals = False
 
         Dim xdoc As Windows.Data.Xml.Dom.XmlDocument
-        xdoc = Await Windows.Data.Xml.Dom.XmlDocument.LoadFromFileAsync(sf, xset)
+        xdoc = Await Windows.Data.Xml.Dom.XmlDocument.LoadFromFileAsync(sFile, xset)
 
         'SelectNodesメソッドを使ってXML要素を取得し、ノードを取り出す
-        Dim UriNode As Windows.Data.Xml.Dom.XmlNodeList = (xdoc.SelectNodes("//画像名")) 'セレクトに使う要素名
+        Dim UriNode As Windows.Data.Xml.Dom.XmlNodeList = xdoc.SelectNodes("//画像名") 'セレクトに使う要素名
         Dim ImageFileName As String
         ' Each download is awaited before the next request, so grid order follows document order;
         ' no matching elements leaves the grid empty.
